@@ -162,7 +162,6 @@ Partial Class GenExo
         '
         'FolderBrowserDialog1
         '
-        Me.FolderBrowserDialog1.RootFolder = System.Environment.SpecialFolder.CommonDocuments
         Me.FolderBrowserDialog1.SelectedPath = "ALLUSERSPROFILE/GenExo"
         '
         'browse

@@ -37,7 +37,7 @@ Public Class GenExo
         If TreeView1.SelectedNode IsNot Nothing Then
             Dim I As Integer
 
-            I = TreeView1.SelectedNode.Index
+            I = TreeView1.Nodes.Count - 1
             I += 1
             NoeudMax += 1
 
@@ -439,11 +439,11 @@ Public Class GenExo
         ' creation de la gestion des boutons calculatrice
         For Each Key As Integer In Dict.Keys
             If Dict1.Item(Key) = "MathQuill" Then
-                ' wwdrap0 is shared by all calculators. Each click flips it between 1 and -1, and
-                ' -1 shows the clicked body.
+                ' Each click shows the clicked body if it is hidden and hides it otherwise, so each
+                ' calculator keeps its own state.
                 ScriptFinal += vbCrLf & "function click_calc(ss)" & vbCrLf &
-            "         { wwdrap0=-wwdrap0;" & vbCrLf &
-            "           if (wwdrap0===-1){ss.style.display='block'}" & vbCrLf &
+            "         {" & vbCrLf &
+            "           if (ss.style.display==='none'){ss.style.display='block'}" & vbCrLf &
             "            else {ss.style.display='none'}}" & vbCrLf &
             "button = document.getElementById('Calc_button" + Key.ToString + "');" & vbCrLf &
             "button.addEventListener('click', event => {" & vbCrLf & vbCrLf &
@@ -642,11 +642,11 @@ Public Class GenExo
         sr.WriteLine(HtmlFinal + ScriptFinal)
         sr.Close()
 
-        System.Diagnostics.Process.Start(FolderBrowserDialog1.SelectedPath.ToString & "\" + "test.html")
         ' The application's js and css folder contents are copied beside test.html, overwriting
         ' existing files.
         My.Computer.FileSystem.CopyDirectory(My.Computer.FileSystem.CurrentDirectory() + "\" + "js", FolderBrowserDialog1.SelectedPath.ToString(), True)
         My.Computer.FileSystem.CopyDirectory(My.Computer.FileSystem.CurrentDirectory() + "\" + "css", FolderBrowserDialog1.SelectedPath.ToString(), True)
+        System.Diagnostics.Process.Start(FolderBrowserDialog1.SelectedPath.ToString & "\" + "test.html")
 
 
     End Sub
@@ -733,51 +733,51 @@ Public Class GenExo
         ' Starts at -1 so that the first "&~" record, the Global node, becomes index 0.
         NoeudMax = -1
         NommaxNoeud = Nothing
-        ' Every line is tested, including continuation lines of a multi-line "&D" block, and
-        ' markers are matched with Contains, not at the start. Block code that contains "&~",
-        ' "&?", "&#", "&/", "&E", "&_" or "&D" anywhere is read back as a record.
+        ' Every line is tested, including continuation lines of a multi-line "&D" block. Markers
+        ' are matched at the start of the line only, so block code holding "&#", "&E" or another
+        ' marker elsewhere, such as an HTML entity, is not read back as a record.
         For i = 0 To retArray.Count - 1
-            If retArray(i).Contains("&~") Then
+            If retArray(i).StartsWith("&~") Then
                 dummy.Text = retArray(i).Replace("&~", "")
 
                 NoeudMax += 1
                 ReDim Preserve NommaxNoeud(NoeudMax)
-            ElseIf retArray(i).Contains("&?") Then
+            ElseIf retArray(i).StartsWith("&?") Then
                 dummy.Tag = retArray(i).Replace("&?", "")
 
-            ElseIf retArray(i).Contains("&#") Then
+            ElseIf retArray(i).StartsWith("&#") Then
                 dummy.ForeColor = Color.FromArgb(retArray(i).Replace("&#", ""))
 
-            ElseIf retArray(i).Contains("&/") Then
-                If retArray(i).Contains("&/" & "&") Then
+            ElseIf retArray(i).StartsWith("&/") Then
+                If retArray(i).StartsWith("&/" & "&") Then
                     dummy.Nodes.Add(retArray(i).Replace("&/" & "&", ""))
                     ' NommaxNoeud(g) is rebuilt as the number of children read. This equals the
                     ' highest key suffix only while the group's suffixes run 1..n without gaps,
                     ' which is how insertion numbers them.
                     NommaxNoeud(NoeudMax) += 1
-                ElseIf retArray(i).Contains("&/" & "°") Then
+                ElseIf retArray(i).StartsWith("&/" & "°") Then
                     dummy.LastNode.Tag = retArray(i).Replace("&/" & "°", "")
 
-                ElseIf retArray(i).Contains("&/" & "|") Then
+                ElseIf retArray(i).StartsWith("&/" & "|") Then
                     dummy.LastNode.ForeColor = Color.FromArgb(retArray(i).Replace("&/" & "|", ""))
 
                 End If
 
 
-            ElseIf retArray(i).Contains("&E") Then
+            ElseIf retArray(i).StartsWith("&E") Then
                 s = retArray(i).Replace("&E", "")
 
                 ' The first four characters are the key and the remainder is the block type.
                 dictTypes(Val(Strings.Left(s, 4))) = Strings.Right(s, Len(s) - 4)
 
 
-            ElseIf retArray(i).Contains("&_") Then
+            ElseIf retArray(i).StartsWith("&_") Then
                 ' Clone copies the node together with its children, so dummy can be cleared and
                 ' reused for the next group.
                 TreeView1.Nodes.Add(dummy.Clone())
                 dummy.Remove()
                 dummy.Nodes.Clear()
-            ElseIf retArray(i).Contains("&D") Then
+            ElseIf retArray(i).StartsWith("&D") Then
                 j = i + 1
                 s = retArray(i).Replace("&D", "")
                 thenum = Strings.Right(s, Len(s) - 4)
