@@ -162,7 +162,7 @@ Partial Class GenExo
         '
         'FolderBrowserDialog1
         '
-        Me.FolderBrowserDialog1.SelectedPath = "ALLUSERSPROFILE/GenExo"
+        Me.FolderBrowserDialog1.SelectedPath = "C:\Documents and Settings\All Users\Documents\Genexo"
         '
         'browse
         '

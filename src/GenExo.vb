@@ -195,6 +195,7 @@ Public Class GenExo
         Dim s As String
 
 
+        If TreeView1.SelectedNode Is Nothing Then Exit Sub
         I = TreeView1.SelectedNode.Index
         s = TreeView1.SelectedNode.Text
         ' Node texts end in the four-digit key, so the last four characters find the block.
@@ -632,7 +633,7 @@ Public Class GenExo
         Next
         ScriptFinal += vbCrLf & "'use strict';" & vbCrLf &
         " rmid('corps');" & vbCrLf &
-        " correction_hide();" & s0 + vbCrLf +
+        " correction_hide();" + vbCrLf +
       "  </script>" + vbCrLf
 
 
@@ -733,9 +734,9 @@ Public Class GenExo
         ' Starts at -1 so that the first "&~" record, the Global node, becomes index 0.
         NoeudMax = -1
         NommaxNoeud = Nothing
-        ' Every line is tested, including continuation lines of a multi-line "&D" block. Markers
+        ' Every line is tested except the continuation lines of a multi-line "&D" block. Markers
         ' are matched at the start of the line only, so block code holding "&#", "&E" or another
-        ' marker elsewhere, such as an HTML entity, is not read back as a record.
+        ' marker, such as an HTML entity, is not read back as a record.
         For i = 0 To retArray.Count - 1
             If retArray(i).StartsWith("&~") Then
                 dummy.Text = retArray(i).Replace("&~", "")
@@ -781,14 +782,15 @@ Public Class GenExo
                 j = i + 1
                 s = retArray(i).Replace("&D", "")
                 thenum = Strings.Right(s, Len(s) - 4)
-                ' The block's text ends at the next line starting with "&". save_dict always
-                ' writes the "&E" line right after "&D", so that line stops this loop. A content
-                ' line of its own that starts with "&" would cut the block short on reload.
-                While Strings.Left(retArray(j), 1) <> "&"
+                ' The block's text ends at its "&E" line, which save_dict always writes right
+                ' after "&D". A content line that starts with "&" is kept, and the outer loop
+                ' resumes at the "&E" line.
+                While Not retArray(j).StartsWith("&E" & Strings.Left(s, 4))
                     thenum = thenum + vbCrLf + retArray(j)
                     j = j + 1
                 End While
                 dictContenus(Val(Strings.Left(s, 4))) = thenum
+                i = j - 1
 
             End If
 

@@ -7,7 +7,7 @@ Public Class FichierTests
     Public Sub ChargerGivesBackWhatSauvegarderWrote()
         Dim folder = Path.Combine(Path.GetTempPath(), Path.GetRandomFileName())
         Directory.CreateDirectory(folder)
-        Dim html = "<p>&#8730;2</p>" & vbLf & "<p>&Eacute;tape 1</p>"
+        Dim html = "<p>&#8730;2 et" & vbLf & "&#8730;3</p>" & vbLf & "<p>&Eacute;tape 1</p>"
         Using form = EditorTests.Open()
             form.FolderBrowserDialog1.SelectedPath = folder
             form.Button1.PerformClick()
@@ -20,6 +20,8 @@ Public Class FichierTests
             form.Button1.PerformClick()
 
             form.charger.PerformClick()
+            ' Nothing is selected after loading, so typing changes no block.
+            form.RichTextBox1.Text = "x"
             Dim tree = form.TreeView1.Nodes
             Assert.Equal({"Global0000", "Groupe0100", "Groupe0200"}, tree.Cast(Of TreeNode).Select(Function(n) n.Text))
             Assert.Equal("Enoncé0101", tree(1).Nodes(0).Text)

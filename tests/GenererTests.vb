@@ -32,9 +32,24 @@ Public Class GenererTests
                           "function enonce101()", "affich=""Dériver f(x)=x^2"";"}
             Assert.Contains(part, page)
         Next
+        ' The corrections stay hidden when the page opens.
+        Assert.DoesNotContain(".show()", page.Substring(page.LastIndexOf("correction_hide();")))
         For Each name In {"jquery-3.5.1.min.js", "mathquill.min.js", "mathquill.css", "kickstart.css"}
             Assert.True(File.Exists(Path.Combine(folder, name)), name)
         Next
         Directory.Delete(folder, True)
+    End Sub
+
+    <Fact>
+    Public Sub GenererBeforeChoosingAFolderWritesIntoTheProgramsFolder()
+        Using form = EditorTests.Open()
+            Try
+                form.generer.PerformClick()
+            Catch ex As Win32Exception
+            End Try
+            Dim chosen = Path.GetFullPath(form.FolderBrowserDialog1.SelectedPath)
+            Assert.True(File.Exists(Path.Combine(chosen, "test.html")))
+            Directory.Delete(chosen, True)
+        End Using
     End Sub
 End Class
