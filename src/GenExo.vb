@@ -20,7 +20,7 @@ Public Class GenExo
     Public Titre As String
 
    
-    Private Sub Form1_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub GenExo_Load(sender As Object, e As EventArgs) Handles MyBase.Load
 
         My.Computer.FileSystem.CreateDirectory("C:\Documents and Settings\All Users\Documents\Genexo")
         TreeView1.Nodes.Add("Global0000")
@@ -56,14 +56,14 @@ Public Class GenExo
 
     End Sub
 
-    Private Sub insertion(i, j)
+    Private Sub insertion(i, typeBloc)
         If TreeView1.SelectedNode IsNot Nothing Then
             ' Only top-level nodes (Global or a group) start with "G", so i is always a group
             ' index here.
             If Strings.Left(TreeView1.SelectedNode.Text.ToString, 1) = "G" Then
 
                 Dim textecontenu As String = "/* <! -- Attention HTML ici ! -->"
-                Dim deuxK As String
+                Dim cle As String
 
 
                 ' The array can be shorter than the group count, for example after LoadTree, so it
@@ -76,47 +76,47 @@ Public Class GenExo
                 ' The key is 100 × group index + the per-group counter. For example, the second
                 ' block in group 1 is 102, written "0102". A group holds at most 99 blocks: a
                 ' hundredth would produce 100 × (i+1), the key of the next group.
-                deuxK = (100 * i + NommaxNoeud(i)).ToString
-                If Len(deuxK) = 1 Then
-                    deuxK = "000" + deuxK
+                cle = (100 * i + NommaxNoeud(i)).ToString
+                If Len(cle) = 1 Then
+                    cle = "000" + cle
                 End If
-                If Len(deuxK) = 2 Then
-                    deuxK = "00" + deuxK
+                If Len(cle) = 2 Then
+                    cle = "00" + cle
                 End If
-                If Len(deuxK) = 3 Then
-                    deuxK = "0" + deuxK
+                If Len(cle) = 3 Then
+                    cle = "0" + cle
                 End If
-                TreeView1.Nodes.Item(i).Nodes.Add(j + deuxK)
+                TreeView1.Nodes.Item(i).Nodes.Add(typeBloc + cle)
 
                 TreeView1.SelectedNode = TreeView1.Nodes.Item(i)
                 TreeView1.SelectedNode.Expand()
                 TreeView1.SelectedNode = TreeView1.Nodes.Item(i)
                 ' Dict.Add fails on an existing key, so content already held under this key, such
                 ' as after a reload, is kept and not replaced by the template.
-                If Not Dict.Exists(100 * i + NommaxNoeud(i)) AndAlso Not j = "Groupe" Then
-                    If j = "JsScript" Then
+                If Not Dict.Exists(100 * i + NommaxNoeud(i)) AndAlso Not typeBloc = "Groupe" Then
+                    If typeBloc = "JsScript" Then
                         textecontenu = "/* Code JS, qui sera dans la fonction JsScript" + (100 * i + NommaxNoeud(i)).ToString + "() */" + vbCrLf
                     End If
-                    If j = "MathQuill" Then
+                    If typeBloc = "MathQuill" Then
                         textecontenu = "/* L'entrée Mathquill est enteredMath(" + (100 * i + NommaxNoeud(i)).ToString + ") */" + vbCrLf
                     End If
-                    If j = "Enoncé" Then
+                    If typeBloc = "Enoncé" Then
                         textecontenu = "/* L'affichage est dans la variable affich: l'ensemble est dans une fonction js */" + vbCrLf +
                         "     affich="" "";"
                     End If
-                    If j = "Correction" Then
+                    If typeBloc = "Correction" Then
                         textecontenu = "/*L'affichage est dans la variable affich: l'ensemble est dans une fonction js */" + vbCrLf +
                         "     affich="" "";"
                     End If
-                    If j = "CheckBox" Then
+                    If typeBloc = "CheckBox" Then
                         textecontenu = "/* Vous écrivez le corps d'une fonction qui renvoie le contenu de la variable booléenne test */" + vbCrLf +
                           "test=true; "
                     End If
-                    If j = "SelectBox" Then
+                    If typeBloc = "SelectBox" Then
                         ' The select id uses the padded key (e.g. select0102), while the ids
                         ' generated in Generer_Click use the plain number (enonce102, MthQ102).
                         textecontenu = "<! -- Attention HTML ici ! -->" + vbCrLf +
-                        "<select id=""select" + deuxK + """>" + vbCrLf +
+                        "<select id=""select" + cle + """>" + vbCrLf +
                          "                    <option value = ""0"">-- Choose --</Option>" + vbCrLf +
                          "                    <option value = ""1"">positive</Option>" + vbCrLf +
                          "                    <option value = ""2"">négative</Option>" + vbCrLf +
@@ -125,7 +125,7 @@ Public Class GenExo
 
                     End If
                     Dict.Add(100 * i + NommaxNoeud(i), textecontenu)
-                    Dict1.Add(100 * i + NommaxNoeud(i), j)
+                    Dict1.Add(100 * i + NommaxNoeud(i), typeBloc)
                 End If
                 TreeView1.Select()
             End If
@@ -246,22 +246,22 @@ Public Class GenExo
     End Sub
     Private Sub Generer_Click(sender As Object, e As EventArgs) Handles generer.Click
 
-        Dim tt As String
+        Dim Senonce As String
         Dim NbreCB As Integer
         Dim NbreMQ As Integer
         Dim NbreEnonce As Integer
-        Dim posMQ As Integer
+        Dim posCB As Integer
         Dim IndiceDict As Integer
         Dim i As Integer
         Dim j As Integer
-        Dim l As Integer
-        Dim s0 As String
+        Dim posEnonce As Integer
+        Dim ScorrectionShow As String
         Dim Sjscript As String
         Dim Scorrection As String
         Dim m As Integer
         NbreCB = 0
         NbreMQ = 0
-        posMQ = 0
+        posCB = 0
 
         HtmlFinal = vbCrLf &
 "<!DOCTYPE html>" & vbCrLf &
@@ -323,15 +323,15 @@ Public Class GenExo
                 ' ReDim gives NbreCB + 1 slots filled from index 0, so the top slot stays empty.
                 ' The same holds for Enonce.
                 ReDim Preserve CheckB(NbreCB)
-                CheckB(posMQ) = Key
-                posMQ += 1
+                CheckB(posCB) = Key
+                posCB += 1
 
             End If
             If Dict1.Item(Key) = "Enoncé" Then
                 NbreEnonce += 1
                 ReDim Preserve Enonce(NbreEnonce)
-                Enonce(l) = Key
-                l += 1
+                Enonce(posEnonce) = Key
+                posEnonce += 1
             End If
 
         Next
@@ -514,7 +514,7 @@ Public Class GenExo
         "initialisation();" & vbCrLf
         For Each Key As Integer In Dict.Keys
             If Dict1.Item(Key) = "Enoncé" Then
-                tt += "enonce" + Key.ToString + "();" + vbCrLf
+                Senonce += "enonce" + Key.ToString + "();" + vbCrLf
             End If
             If Dict1.Item(Key) = "Correction" Then
                 Scorrection += "correction" + Key.ToString + "();" + vbCrLf
@@ -525,7 +525,7 @@ Public Class GenExo
         Next
         ' On regeneration the JsScript functions run first, then the corrections, then the
         ' statements. Values set by scripts are therefore in place before affich is built.
-        ScriptFinal += Sjscript + Scorrection + tt + vbCrLf +
+        ScriptFinal += Sjscript + Scorrection + Senonce + vbCrLf +
          "rmid('corps');" & vbCrLf &
          "correction_hide();" & vbCrLf &
          "}" & vbCrLf &
@@ -550,18 +550,18 @@ Public Class GenExo
         "}else {correction_hide()}}" & vbCrLf &
         ");" & vbCrLf &
         "function correction_hide(){"
-        s0 = ""
+        ScorrectionShow = ""
 
         For Each Key As Integer In Dict.Keys
             If Dict1.Item(Key) = "Correction" Then
                 ScriptFinal += "$('#correction" + Key.ToString + "').hide();" & vbCrLf
-                s0 += "$('#correction" + Key.ToString + "').show();" & vbCrLf
+                ScorrectionShow += "$('#correction" + Key.ToString + "').show();" & vbCrLf
             End If
         Next
         ScriptFinal += "}" & vbCrLf &
 "      " & vbCrLf &
 "function correction_show(){"
-        ScriptFinal += s0 + "}" & vbCrLf &
+        ScriptFinal += ScorrectionShow + "}" & vbCrLf &
                 "          " & vbCrLf &
                 "      " & vbCrLf &
                 "function initialisation(){" & vbCrLf &
@@ -722,7 +722,7 @@ Public Class GenExo
         Dim i As Integer
         Dim j As Integer
         Dim s As String
-        Dim thenum As String
+        Dim contenu As String
 
         retArray = File.ReadAllLines(path).ToList
 
@@ -781,15 +781,15 @@ Public Class GenExo
             ElseIf retArray(i).StartsWith("&D") Then
                 j = i + 1
                 s = retArray(i).Replace("&D", "")
-                thenum = Strings.Right(s, Len(s) - 4)
+                contenu = Strings.Right(s, Len(s) - 4)
                 ' The block's text ends at its "&E" line, which save_dict always writes right
                 ' after "&D". A content line that starts with "&" is kept, and the outer loop
                 ' resumes at the "&E" line.
                 While Not retArray(j).StartsWith("&E" & Strings.Left(s, 4))
-                    thenum = thenum + vbCrLf + retArray(j)
+                    contenu = contenu + vbCrLf + retArray(j)
                     j = j + 1
                 End While
-                dictContenus(Val(Strings.Left(s, 4))) = thenum
+                dictContenus(Val(Strings.Left(s, 4))) = contenu
                 i = j - 1
 
             End If
