@@ -37,8 +37,7 @@ Public Class GenExo
         If TreeView1.SelectedNode IsNot Nothing Then
             Dim I As Integer
 
-            I = TreeView1.Nodes.Count - 1
-            I += 1
+            I = TreeView1.Nodes.Count
             NoeudMax += 1
 
             ' The group key is 100 × NoeudMax. For NoeudMax = 3 the text is "Groupe0300", whose
@@ -134,69 +133,48 @@ Public Class GenExo
 
     Private Sub Bouton_correction_Click(sender As Object, e As EventArgs) Handles bouton_correction.Click
         If TreeView1.SelectedNode IsNot Nothing Then
-            Dim I As Integer
-            I = TreeView1.SelectedNode.Index
-            Dim j As String = "Correction"
-            insertion(I, j)
+            insertion(TreeView1.SelectedNode.Index, "Correction")
         End If
 
     End Sub
 
     Private Sub Bouton_enonce_Click(sender As Object, e As EventArgs) Handles bouton_enonce.Click
         If TreeView1.SelectedNode IsNot Nothing Then
-            Dim I As Integer
-            I = TreeView1.SelectedNode.Index
-            Dim j As String = "Enoncé"
-            insertion(I, j)
+            insertion(TreeView1.SelectedNode.Index, "Enoncé")
         End If
 
     End Sub
 
     Private Sub Bouton_mathquill_Click(sender As Object, e As EventArgs) Handles bouton_mathquill.Click
         If TreeView1.SelectedNode IsNot Nothing Then
-            Dim I As Integer
-            I = TreeView1.SelectedNode.Index
-            Dim j As String = "MathQuill"
-            insertion(I, j)
+            insertion(TreeView1.SelectedNode.Index, "MathQuill")
         End If
     End Sub
 
     Private Sub Bouton_checkbox_Click(sender As Object, e As EventArgs) Handles bouton_checkbox.Click
         If TreeView1.SelectedNode IsNot Nothing Then
-            Dim I As Integer
-            I = TreeView1.SelectedNode.Index
-            Dim j As String = "CheckBox"
-            insertion(I, j)
+            insertion(TreeView1.SelectedNode.Index, "CheckBox")
         End If
     End Sub
 
     Private Sub Bouton_jscript_Click(sender As Object, e As EventArgs) Handles bouton_jscript.Click
         If TreeView1.SelectedNode IsNot Nothing Then
-            Dim I As Integer
-            I = TreeView1.SelectedNode.Index
-            Dim j As String = "JsScript"
-            insertion(I, j)
+            insertion(TreeView1.SelectedNode.Index, "JsScript")
 
         End If
     End Sub
 
     Private Sub Bouton_selectbox_Click(sender As Object, e As EventArgs) Handles bouton_selectbox.Click
         If TreeView1.SelectedNode IsNot Nothing Then
-            Dim I As Integer
-            I = TreeView1.SelectedNode.Index
-
-            Dim j As String = "SelectBox"
-            insertion(I, j)
+            insertion(TreeView1.SelectedNode.Index, "SelectBox")
         End If
     End Sub
 
     Private Sub RichTextBox1_TextChanged(sender As Object, e As EventArgs) Handles RichTextBox1.TextChanged
-        Dim I As Integer
         Dim s As String
 
 
         If TreeView1.SelectedNode Is Nothing Then Exit Sub
-        I = TreeView1.SelectedNode.Index
         s = TreeView1.SelectedNode.Text
         ' Node texts end in the four-digit key, so the last four characters find the block.
         ' "Global0000" gives 0, "Groupe0300" gives 300, and "Enoncé0102" gives 102. Keys must stay
@@ -225,11 +203,9 @@ Public Class GenExo
     End Function
     Private Sub TreeView1_AfterSelect(sender As Object, e As TreeViewEventArgs) Handles TreeView1.AfterSelect
 
-        Dim I As Integer
         Dim s As String
 
 
-        I = TreeView1.SelectedNode.Index
         s = TreeView1.SelectedNode.Text
         s = Strings.Right(s, 4)
 
@@ -587,7 +563,7 @@ Public Class GenExo
         "function enteredMath(boardNum){" & vbCrLf &
         "return MF0[boardNum].answerMathField.latex();}" & vbCrLf &
         "let nbreMQ =" + m.ToString + vbCrLf &
-        "let wwdrap=1;wwdrap0=1;" & vbCrLf
+        "let wwdrap=1;" & vbCrLf
 
         For Each Key As Integer In Dict.Keys
 
